@@ -38,12 +38,11 @@ Public Class Form1
             ElseIf Radio_protocolo4.Checked Then
                 Protocolo = True
             Else
-                ' The message does not stop the steps below, so the port still opens.
                 If MsgBox("Seleccione el protocolo") Then
+                    Exit Sub
                 End If
             End If
 
-            SerialPort1.PortName = ComboBox1.SelectedItem
             If SerialPort1.IsOpen Then
                 MsgBox("El puerto ya esta abierto")
                 Button1.Enabled = False
@@ -53,6 +52,7 @@ Public Class Form1
                 SerialPort1.DiscardInBuffer()
                 Exit Sub
             End If
+            SerialPort1.PortName = ComboBox1.SelectedItem
             ' Only speed and data bits are set. Parity, stop bits and handshake keep the
             ' component's values.
             SerialPort1.BaudRate = 9600
