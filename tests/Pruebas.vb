@@ -119,15 +119,15 @@ Public Class Pruebas
     <Fact>
     Sub Protocolo_0_une_la_trama_y_la_muestra_con_3_o_1_decimales()
         Con_Form1(Sub(f)
-                      Llega(f, STX & "0012")
+                      Llega(f, STX & "1012")
                       Assert.Equal("000,000", f.Text_Recibido.Text)
                       Llega(f, "345" & ETX)
-                      Assert.Equal("012.345   Kg", f.Text_Recibido.Text)
-                      Assert.Equal(STX & "0012345" & ETX, f.Dato_crudo.Text)
-                      Assert.Contains("--> " & STX & "0012345" & ETX, f.TextBox_log.Text)
+                      Assert.Equal("1012.345   Kg", f.Text_Recibido.Text)
+                      Assert.Equal(STX & "1012345" & ETX, f.Dato_crudo.Text)
+                      Assert.Contains("--> " & STX & "1012345" & ETX, f.TextBox_log.Text)
                       f.ComboBox_decimales.SelectedIndex = 1
-                      Llega(f, STX & "0012345" & ETX)
-                      Assert.Equal("1234.5   Kg", f.Text_Recibido.Text)
+                      Llega(f, STX & "1234567" & ETX)
+                      Assert.Equal("123456.7   Kg", f.Text_Recibido.Text)
                   End Sub, 0)
     End Sub
 
