@@ -23,6 +23,9 @@ Public Class Linea
     Sub Dispose() Implements IDisposable.Dispose
         Lejos.Close()
         Socat.Kill()
+        Socat.WaitForExit()
+        IO.File.Delete(Puerto_Prueba)
+        IO.File.Delete(Lejos_Prueba)
     End Sub
 End Class
 
