@@ -57,7 +57,12 @@ Public Class Form1
             ' component's values.
             SerialPort1.BaudRate = 9600
             SerialPort1.DataBits = 8
-            SerialPort1.Open()
+            Try
+                SerialPort1.Open()
+            Catch ex As Exception
+                MsgBox(ex.Message)
+                Exit Sub
+            End Try
             Button1.Enabled = False
             Button2.Enabled = True
             Button3.Enabled = True
@@ -117,7 +122,7 @@ Public Class Form1
             'AA:Indicador de estabilidad: i= Inestable, E= Estable
             'XX.XX: peso
             TextBox_log.AppendText(Dato_Recibido + vbCrLf)
-            buffer += Dato_Recibido
+            If Radio_protocolo0.Checked Then buffer += Dato_Recibido
 
             ' A protocol 0 frame must start with ChrW(2) at index 0 and end with ChrW(3). Until
             ' ChrW(3) arrives, the buffer is kept so the next event can complete the frame.
@@ -219,7 +224,7 @@ Public Class Form1
                     End If
                     ' This format carries its own decimal point, so no division is applied. There
                     ' is no stability flag, so it is always painted stable.
-                    Text_Recibido.Text = Format(Val(Dato_Recibido), "#00.000") & "   Kg"
+                    Text_Recibido.Text = Format(Val(Dato_Recibido.Substring(1, 7)), "#00.000") & "   Kg"
                     Text_Recibido.BackColor = Estable
                     Label1.Text = ""
                 End If

@@ -53,6 +53,11 @@ Public Class Pruebas
                       f.ComboBox1.SelectedIndex = -1
                       Assert.Equal({"Seleccione un puerto primero"}, Mensajes(Sub() f.Button1.PerformClick()))
                       Assert.False(f.SerialPort1.IsOpen)
+                      ' A port listed but unplugged since: its error is shown.
+                      f.ComboBox1.SelectedIndex = f.ComboBox1.Items.Add("/dev/ttyUSB_ausente")
+                      Assert.Single(Mensajes(Sub() f.Button1.PerformClick()))
+                      Assert.False(f.SerialPort1.IsOpen)
+                      Assert.True(f.Button1.Enabled)
                   End Sub)
     End Sub
 
@@ -158,7 +163,7 @@ Public Class Pruebas
     <Fact>
     Sub Protocolo_3_muestra_el_peso_con_su_punto()
         Con_Form1(Sub(f)
-                      Llega_Respuesta(f, " 012.345")
+                      Llega_Respuesta(f, STX & "012.345")
                       Assert.Equal("12.345   Kg", f.Text_Recibido.Text)
                       Assert.Equal("012.345CR", f.Dato_crudo.Text)
                       Assert.Equal(Color.Green, f.Text_Recibido.BackColor)
@@ -173,6 +178,10 @@ Public Class Pruebas
                       Assert.Equal("12.345   Kg", f.Text_Recibido.Text)
                       Llega_Respuesta(f, STX & "000500" & vbCr)
                       Assert.Equal("00.500   Kg", f.Text_Recibido.Text)
+                      ' Then protocol 0: its first frame reads on its own.
+                      f.Radio_protocolo0.Checked = True
+                      Llega(f, STX & "0012345" & ETX)
+                      Assert.Equal("012.345   Kg", f.Text_Recibido.Text)
                   End Sub, 4)
     End Sub
 

@@ -52,7 +52,7 @@ Module Balanza
             Case ChrW(7)
                 Return ChrW(2) & Format(Gramos, "00000") & Letra & vbCr
             Case "P"c
-                Return ChrW(2) & " " & Format(Gramos \ 1000, "000") & "." & Format(Gramos Mod 1000, "000")
+                Return ChrW(2) & ChrW(2) & Format(Gramos \ 1000, "000") & "." & Format(Gramos Mod 1000, "000")
             Case "W"c
                 Return ChrW(2) & ChrW(2) & Format(Gramos, "000000") & vbCr
         End Select
