@@ -12,6 +12,10 @@ Public Class Linea
     Private ReadOnly Socat As Process
 
     Sub New()
+        ' System.Drawing starts first: libgdiplus opens and closes the display as it starts, and
+        ' under load Xvfb reset the connection that Form1 opened right after it.
+        Using Imagen As New Bitmap(1, 1), Lienzo As Graphics = Graphics.FromImage(Imagen)
+        End Using
         IO.File.Delete(Puerto_Prueba)
         IO.File.Delete(Lejos_Prueba)
         Socat = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & Puerto_Prueba & " pty,raw,echo=0,link=" & Lejos_Prueba) With {.UseShellExecute = False})
