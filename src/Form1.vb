@@ -131,8 +131,6 @@ Public Class Form1
                 If (Index_inicial = 0) Then
                     Dim Index_final As Integer = buffer.IndexOf(ChrW(3), Index_inicial)
                     If Index_inicial <> -1 AndAlso Index_final <> -1 Then
-                        Dim str As String = buffer.Substring(Index_inicial + 1, Index_final - Index_inicial - 1)
-
                         'Checar si fueron 3 decimales o 1 decimal
                         If ComboBox_decimales.SelectedIndex = 0 Then
                             ' Mid is 1-based, so it takes the 7 characters after ChrW(2).
@@ -216,8 +214,6 @@ Public Class Form1
                     Dato_Recibido = SerialPort1.ReadExisting
                     ' The trailing carriage return is shown as the literal text "CR".
                     Dato_crudo.Text = Dato_Recibido.Substring(1, 7) & "CR"
-                    Dim N1 As String = Dato_Recibido.Substring(1, 3)
-                    Dim N2 As String = Dato_Recibido.Substring(5, 3)
                     If Not IsNumeric(Dato_Recibido.Substring(1, 3)) Or Not IsNumeric(Dato_Recibido.Substring(5, 3)) Then
                         SerialPort1.DiscardInBuffer()
                         Exit Sub
@@ -245,7 +241,6 @@ Public Class Form1
                 If SerialPort1.BytesToRead = 7 Then
                     Dato_Recibido = SerialPort1.ReadExisting
                     Dato_crudo.Text = "STX" & Dato_Recibido.Substring(1, 5)
-                    Dim NU As String = "STX" & Dato_Recibido.Substring(1, 5)
                     If Not IsNumeric(Dato_Recibido.Substring(1, 6)) Then
                         SerialPort1.DiscardInBuffer()
                         Exit Sub
@@ -257,7 +252,6 @@ Public Class Form1
                 If SerialPort1.BytesToRead = 8 Then
                     Dato_Recibido = SerialPort1.ReadExisting
                     Dato_crudo.Text = "STX" & Dato_Recibido.Substring(1, 6)
-                    Dim NU As String = Dato_Recibido.Substring(1, 6)
                     If Not IsNumeric(Dato_Recibido.Substring(1, 6)) Then
                         SerialPort1.DiscardInBuffer()
                         Exit Sub
