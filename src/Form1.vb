@@ -272,13 +272,13 @@ Public Class Form1
         If Radio_protocolo0.Checked Then
             ' Sends character code 5. Protocol 1 sends two code 7 characters and protocol 2 sends
             ' one, matching the radio labels.
-            Peso_Cheque = ChrW(CInt("05"))
+            Peso_Cheque = ChrW(5)
         End If
         If Radio_protocolo1.Checked Then
-            Peso_Cheque = ChrW(CInt("07")) + ChrW(CInt("07"))
+            Peso_Cheque = ChrW(7) + ChrW(7)
         End If
         If Radio_protocolo2.Checked Then
-            Peso_Cheque = ChrW(CInt("07"))
+            Peso_Cheque = ChrW(7)
         End If
         If Radio_protocolo3.Checked Then
             Peso_Cheque = "P"
